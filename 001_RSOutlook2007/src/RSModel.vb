@@ -1,0 +1,105 @@
+Public Class RSModel
+    Public dsData As DataSet
+    Private contactRef As String = ""
+    Private contactName As String
+    Private contactDescriptor As Integer
+    Private contactStatus As String
+    Private emailAddress1 As String = ""
+    Private checked As Boolean = False
+    Private mailSender As String
+    Private dvSectors As DataView
+    Private shortUser As String = ""
+    Private lookup As String = "Select ContactId, DisplayName, Descriptor, ContactStatus " & _
+                                 "From Contacts Where EMail LIKE '{0}%' OR Email2 Like '{0}%'"
+
+    Public Sub New()
+        dsData = Globals.ThisAddIn.dsData.Clone()
+    End Sub
+
+    Public Property IsChecked() As Boolean
+        Get
+            Return checked
+        End Get
+        Set(ByVal Value As Boolean)
+            checked = Value
+        End Set
+    End Property
+
+    Public Property EmailAddress() As String
+        Get
+            Return emailAddress1
+        End Get
+        Set(ByVal Value As String)
+            emailAddress1 = Value
+        End Set
+    End Property
+
+    Public Property ContactId() As String
+        Get
+            Return contactRef
+        End Get
+        Set(ByVal Value As String)
+            contactRef = Value
+        End Set
+    End Property
+
+    Public Property DisplayName() As String
+        Get
+            Return contactName
+        End Get
+        Set(ByVal Value As String)
+            contactName = Value
+        End Set
+    End Property
+
+    Public ReadOnly Property Descriptor() As Integer
+        Get
+            Return contactDescriptor
+        End Get
+    End Property
+
+    Public ReadOnly Property Status() As String
+        Get
+            Return contactStatus
+        End Get
+    End Property
+
+    Public Property SenderName() As String
+        Get
+            Return mailSender
+        End Get
+        Set(ByVal Value As String)
+            mailSender = Value
+        End Set
+    End Property
+
+    Public Property ShortUsername() As String
+        Get
+            Return shortUser
+        End Get
+        Set(ByVal Value As String)
+            shortUser = Value
+        End Set
+    End Property
+
+    Public Function FindContact(ByVal emailAddr As String) As Boolean
+
+
+        Dim dtLocals As DataTable
+        Dim safeAddr As String = ""
+        If emailAddr IsNot Nothing Then safeAddr = emailAddr.Replace("'", "''")
+
+        dtLocals = Globals.ThisAddIn.DataServer.SQLQuery(String.Format(lookup, safeAddr))
+        If dtLocals.Rows.Count = 0 Then
+            contactRef = ""
+            dtLocals.Dispose()
+            Return False
+        End If
+        contactRef = dtLocals.Rows(0)(0).ToString()
+        contactName = dtLocals.Rows(0)(1).ToString()
+        contactDescriptor = CInt(dtLocals.Rows(0)(2).ToString())
+        contactStatus = dtLocals.Rows(0)(3).ToString()
+        dtLocals.Dispose()
+        Return True
+    End Function 'FindContact
+End Class
