@@ -11,6 +11,7 @@ Public Class RSControl
 
     Public Sub New()
         RSModel = New RSModel()
+        If Not Globals.ThisAddIn.connected Then Return
         RSModel.dsData.Tables("Sectors").Merge(Globals.ThisAddIn.DataServer.SQLQuery("Select * From Sectors"))
         RSModel.dsData.Tables("Sectors").AcceptChanges()
 
