@@ -34,7 +34,7 @@ Public Class EmailReceived
     ''' Month then four-digit year, six digits in all. It is fixed when the instance is created and
     ''' names the server folder for both log text and attachments.
     ''' </summary>
-    Private monthFolder As String = DateTime.Today.ToString("MMyyyy")
+    Private monthFolder As String = Date.Today.ToString("MMyyyy")
 
     ''' <summary>
     ''' Senders with no matching contact are ignored. The message is logged only when it has an
