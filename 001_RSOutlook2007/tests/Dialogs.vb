@@ -38,15 +38,32 @@ Public Class Dialogs
         Next
     End Sub
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        ticker.Dispose()
+    End Sub
+End Class
+
+''' <summary>Base of the add-in's tests: the mail windows that a test opens are closed after it.</summary>
+Public MustInherit Class WindowTests
+    Implements IDisposable
+
+    Protected ReadOnly fixture As AddInFixture
+
+    Protected Sub New(ByVal fixture As AddInFixture)
+        Me.fixture = fixture
+    End Sub
+
     ''' <summary>Opens a read or compose window of the mail, as the user does.</summary>
-    Public Shared Function Open(ByVal host As Host, ByVal mail As MailItem, Optional ByVal compose As Boolean = False) As MailWindow
-        Dim window As MailWindow = host.Open(mail, compose)
+    Protected Function Open(ByVal mail As MailItem, Optional ByVal compose As Boolean = False, Optional ByVal host As Host = Nothing) As MailWindow
+        Dim window As MailWindow = If(host, fixture.Host).Open(mail, compose)
         window.Show()
         Application.DoEvents()
         Return window
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        ticker.Dispose()
+        For Each window As MailWindow In Application.OpenForms.OfType(Of MailWindow)().ToArray()
+            window.Close()
+        Next
     End Sub
 End Class

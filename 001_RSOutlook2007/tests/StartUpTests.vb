@@ -2,21 +2,20 @@ Imports Microsoft.Office.Tools.Ribbon
 
 <Collection("AddIn")>
 Public Class StartUpTests
-    Private ReadOnly fixture As AddInFixture
+    Inherits WindowTests
 
     Public Sub New(ByVal fixture As AddInFixture)
-        Me.fixture = fixture
+        MyBase.New(fixture)
     End Sub
 
     <Fact>
     Public Sub StartsConnectedAndReadWindowLoadsRibbon1()
         Assert.True(Globals.ThisAddIn.connected)
         Assert.Equal("ContactId", Globals.ThisAddIn.dsData.Tables("Contacts").PrimaryKey(0).ColumnName)
-        Dim window = Dialogs.Open(fixture.Host, Mail("Ann Lee", "ann@start.example", "Hello", "Body"))
+        Dim window = Open(Mail("Ann Lee", "ann@start.example", "Hello", "Body"))
         Dim ribbon As Ribbon1 = window.Ribbons.OfType(Of Ribbon1)().Single()
         Assert.Equal("Find Sender", ribbon.ToggleButton1.Label)
         Assert.False(ribbon.Button2.Enabled)
-        window.Close()
     End Sub
 
     <Fact>
@@ -25,10 +24,8 @@ Public Class StartUpTests
         Try
             Assert.False(Globals.ThisAddIn.connected)
             Using dialogs As New Dialogs()
-                Dim compose = Dialogs.Open(host, New MailItem With {.To = "ann@start.example"}, True)
-                compose.Ribbons.OfType(Of Ribbon2)().Single().ToggleButton1.PerformClick()
-                compose.Close()
-                Dim window = Dialogs.Open(host, Mail("Ann Lee", "ann@start.example", "Hello", "Body"))
+                Open(New MailItem With {.To = "ann@start.example"}, True, host).Ribbons.OfType(Of Ribbon2)().Single().ToggleButton1.PerformClick()
+                Dim window = Open(Mail("Ann Lee", "ann@start.example", "Hello", "Body"), False, host)
                 Dim ribbon As Ribbon1 = window.Ribbons.OfType(Of Ribbon1)().Single()
                 ribbon.ToggleButton1.PerformClick()
                 Assert.False(ribbon.Gallery1.Visible)
@@ -39,7 +36,6 @@ Public Class StartUpTests
                                                    f.Button1.PerformClick()
                                                End Sub)
                 ribbon.Button1.PerformClick()
-                window.Close()
                 Assert.Equal({"You must close and re-open Outlook for the change to take effect"}, dialogs.Messages)
             End Using
             Global.RSOutlook2007.My.Settings.Reload()

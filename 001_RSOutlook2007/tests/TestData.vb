@@ -20,6 +20,13 @@ Public Module TestData
         Return CStr(row("ContactId"))
     End Function
 
+    ''' <summary>Saves a row of all the table's columns through the add-in's data service.</summary>
+    Public Sub Seed(ByVal table As String, ByVal ParamArray values As Object())
+        Dim ds As DataSet = Globals.ThisAddIn.dsData.Clone()
+        ds.Tables(table).Rows.Add(values)
+        Globals.ThisAddIn.DataSave.SaveData(ds)
+    End Sub
+
     ''' <summary>A received mail, with attachment files of those names holding their own names.</summary>
     Public Function Mail(ByVal sender As String, ByVal address As String, ByVal subject As String, ByVal body As String, ByVal ParamArray attachments As String()) As MailItem
         Dim item As New MailItem With {.SenderName = sender, .SenderEmailAddress = address, .Subject = subject, .Body = body, .ReceivedTime = New Date(2026, 12, 2, 9, 30, 0)}
