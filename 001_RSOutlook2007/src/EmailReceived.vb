@@ -51,6 +51,9 @@ Public Class EmailReceived
             wordEditor = activeInspector.WordEditor
             If wordEditor Is Nothing Then Exit Sub
 
+            ' Clone copies the schema only, so the tables start empty for each mail. Each save
+            ' accepts its rows, so the next SaveData sees just the rows added after it.
+            dsData = Globals.ThisAddIn.dsData.Clone
             Createlog(mailItem)
             SaveAttachments(mailItem)
 
@@ -81,9 +84,6 @@ Public Class EmailReceived
             logText = editor.Range.Text
             If String.IsNullOrEmpty(logText) Then Exit Sub
 
-            ' Clone copies the schema only, so the tables start empty and SaveData sees just the
-            ' rows added here.
-            dsData = Globals.ThisAddIn.dsData.Clone
             dataRow = dsData.Tables("LogItems").NewRow
             dataRow(0) = GetStringKey()
             dataRow("ItemId") = contactRef
@@ -108,6 +108,7 @@ Public Class EmailReceived
                 dataRow.EndEdit()
                 Cursor.Current = Cursors.WaitCursor
                 Globals.ThisAddIn.DataSave.SaveData(dsData)
+                dsData.AcceptChanges()
                 Return
             End If
 
@@ -135,6 +136,7 @@ Public Class EmailReceived
 
             Cursor.Current = Cursors.WaitCursor
             Globals.ThisAddIn.DataSave.SaveData(dsData)
+            dsData.AcceptChanges()
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
