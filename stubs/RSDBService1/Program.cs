@@ -32,8 +32,7 @@ namespace RSDBService1
                 using (var cmd = new SqliteCommand(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql")), conn))
                     cmd.ExecuteNonQuery();
             }
-            var props = new Hashtable { { "port", port }, { "bindTo", "127.0.0.1" } };
-            IChannel channel = protocol == "http" ? (IChannel)new HttpChannel(props, null, null) : new TcpChannel(props, null, null);
+            IChannel channel = protocol == "http" ? (IChannel)new HttpChannel(port) : new TcpChannel(port);
             ChannelServices.RegisterChannel(channel, false);
             foreach (Type type in new[] { typeof(RSFiles1), typeof(RSServer1), typeof(RSSave1) })
                 RemotingConfiguration.RegisterWellKnownServiceType(type, type.Name, WellKnownObjectMode.Singleton);
