@@ -54,6 +54,14 @@ Namespace My
                 Me("ProcessInbox") = value
             End Set
         End Property
+
+        Private Sub MySettings_SettingsSaving(ByVal sender As Object, ByVal e As Global.System.ComponentModel.CancelEventArgs) Handles Me.SettingsSaving
+            ' Mono saves a setting that still holds its default value as an empty one; once
+            ' assigned, each is saved as it is.
+            For Each value As Global.System.Configuration.SettingsPropertyValue In PropertyValues
+                value.PropertyValue = value.PropertyValue
+            Next
+        End Sub
     End Class
 
     Friend Module MySettingsProperty
