@@ -17,12 +17,11 @@ Public Class ThisAddIn
         Globals.ThisAddIn = Me
         RandomNo = New Random()
         AddHandler Application.NewMail, AddressOf Application_NewMail
-
-        Dim url As String = My.Settings.Protocol & "://" & My.Settings.Connection & ":" & My.Settings.ChannelNo & "/"
-        DataFiles = CType(Activator.GetObject(GetType(RSDBService1.RSFiles1), url & "RSFiles1"), RSDBService1.RSFiles1)
-        DataServer = CType(Activator.GetObject(GetType(RSDBService1.RSServer1), url & "RSServer1"), RSDBService1.RSServer1)
-        DataSave = CType(Activator.GetObject(GetType(RSDBService1.RSSave1), url & "RSSave1"), RSDBService1.RSSave1)
         Try
+            Dim url As String = My.Settings.Protocol & "://" & My.Settings.Connection & ":" & My.Settings.ChannelNo & "/"
+            DataFiles = CType(Activator.GetObject(GetType(RSDBService1.RSFiles1), url & "RSFiles1"), RSDBService1.RSFiles1)
+            DataServer = CType(Activator.GetObject(GetType(RSDBService1.RSServer1), url & "RSServer1"), RSDBService1.RSServer1)
+            DataSave = CType(Activator.GetObject(GetType(RSDBService1.RSSave1), url & "RSSave1"), RSDBService1.RSSave1)
             connected = DataFiles.Ping() IsNot Nothing
             For Each tableName As String In New String() {"Contacts", "Candidates", "Sectors", "Users", "LogItems", "LogData", "LogDataIndex", "Attachments"}
                 Dim dtSchema As DataTable = DataServer.SQLQuery("Select * From " & tableName & " Where 1 = 0")
@@ -30,7 +29,8 @@ Public Class ThisAddIn
                 dsData.Tables.Add(dtSchema)
             Next
         Catch ex As Exception
-            ' No server answers: the ribbons still load and every database action returns quietly.
+            ' No server answers, or the settings name none: the ribbons still load and every
+            ' database action returns quietly.
             connected = False
         End Try
     End Sub
