@@ -91,7 +91,6 @@ namespace Microsoft.Office.Interop.Outlook
             list = (to ?? "").Split(';', ',').Select(a => a.Trim()).Where(a => a.Length > 0).Select(a => new Recipient { Address = a }).ToList();
         }
 
-        public int Count { get { return list.Count; } }
         public Recipient Item(int index) { return list[index - 1]; }
     }
 
