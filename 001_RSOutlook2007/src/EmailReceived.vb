@@ -25,11 +25,11 @@ Public Class EmailReceived
     Private dsData As DataSet
     Private wordEditor As Object
     ''' <summary>
-    ''' Prefix match on either address column. {0} is filled twice with the sender address, with
-    ''' single quotes doubled before it is inserted.
+    ''' Whole match, ignoring case, on either address column. {0} is filled twice with the sender
+    ''' address, with single quotes doubled and LIKE's wildcards escaped before it is inserted.
     ''' </summary>
     Private lookup As String = "Select ContactId, DisplayName, Descriptor, ContactStatus From Contacts " _
-    & "Where EMail LIKE '{0}%' OR Email2 Like '{0}%'"
+    & "Where EMail LIKE '{0}' ESCAPE '\' OR Email2 Like '{0}' ESCAPE '\'"
     ''' <summary>
     ''' Month then four-digit year, six digits in all. It is fixed when the instance is created and
     ''' names the server folder for both log text and attachments.
@@ -180,7 +180,7 @@ Public Class EmailReceived
 
     ''' <summary>
     ''' Keeps the sender address and name for later steps. Returns False if the sender cannot be
-    ''' read as a MailItem.
+    ''' read as a MailItem, and also when the lookup fails, after showing the error.
     ''' </summary>
     Public Function FindContact(ByRef mailItem As Object) As Boolean
         Const errCaller As String = "EmailReceived.FindContact"
@@ -191,7 +191,7 @@ Public Class EmailReceived
             SenderName = CType(mailItem, Outlook.MailItem).SenderName
             Return LookupContact(EmailAddress)
         Catch ex As Exception
-
+            If TypeOf mailItem Is Outlook.MailItem Then MessageBox.Show(ex.ToString)
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -201,14 +201,18 @@ Public Class EmailReceived
 
     ''' <summary>
     ''' When several contacts match, only the first row is used. contactRef is cleared when none
-    ''' match.
+    ''' match, and an empty address matches none.
     ''' </summary>
     Private Function LookupContact(ByVal emailAddr As String) As Boolean
 
         Const errCaller As String = "EmailReceived.LookupContact"
         Dim datatable As DataTable
 
-        datatable = Globals.ThisAddIn.DataServer.SQLQuery(String.Format(lookup, If(emailAddr, "").Replace("'", "''")))
+        If String.IsNullOrEmpty(emailAddr) Then
+            contactRef = ""
+            Return False
+        End If
+        datatable = Globals.ThisAddIn.DataServer.SQLQuery(String.Format(lookup, emailAddr.Replace("'", "''").Replace("\", "\\").Replace("%", "\%").Replace("_", "\_").Replace("[", "\[")))
         If datatable.Rows.Count = 0 Then
             contactRef = ""
             datatable.Dispose()
@@ -301,17 +305,21 @@ Public Class EmailReceived
         Dim filename As String
         Dim LocalFilePath As String
         Dim ServerTargetFile As String
+        Dim saved As Boolean
 
         filename = Path.GetFileName(item.FileName)
         ' The attachment is staged in the temp folder under its own file name. It is removed once
-        ' the upload call returns.
+        ' the upload call returns, and only an uploaded file gets an Attachments row.
         LocalFilePath = Path.GetTempPath() & filename
         item.SaveAsFile(LocalFilePath)
 
         ServerTargetFile = "Vacancies\" & monthFolder & "\" & filename
-        SaveToFileServer(LocalFilePath, ServerTargetFile)
+        ' A name already taken on the server gets a new key, so the earlier file is kept.
+        If Globals.ThisAddIn.DataFiles.FileExists(ServerTargetFile) Then ServerTargetFile = "Vacancies\" & monthFolder & "\" & Path.GetFileNameWithoutExtension(filename) & "-" & GetStringKey() & Path.GetExtension(filename)
+        saved = SaveToFileServer(LocalFilePath, ServerTargetFile)
 
         File.Delete(LocalFilePath)
+        If Not saved Then Exit Sub
 
         dataRow = dsData.Tables("Attachments").NewRow
         dataRow(0) = GetStringKey()

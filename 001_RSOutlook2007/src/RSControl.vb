@@ -34,6 +34,7 @@ Public Class RSControl
         Dim ofrm As Credentials = New Credentials()
         Dim dr As DialogResult = ofrm.ShowDialog()
         If dr = DialogResult.Cancel Then
+            ofrm.Dispose()
             Exit Sub
         End If
         My.Settings.Connection = ofrm.Connection
@@ -196,7 +197,8 @@ Public Class RSControl
             RSModel.SenderName = CType(activeInspector.CurrentItem, Outlook.MailItem).SenderName
             Return RSModel.FindContact(RSModel.EmailAddress)
         Catch ex As Exception
-            'nothing else we can do
+            'nothing else we can do, but the sender stays unchecked
+            RSModel.IsChecked = False
         Finally
             Cursor.Current = Cursors.Default
         End Try
@@ -277,6 +279,7 @@ Public Class RSControl
             ofrm.Contact(CStr(edrContact(0)))
 
             Dim dr As DialogResult = ofrm.ShowDialog()
+            ofrm.Dispose()
             Select Case dr
                 Case DialogResult.OK
                     If String.IsNullOrEmpty(edrContact("DisplayName").ToString().Trim()) Then
@@ -316,6 +319,7 @@ Public Class RSControl
         Dim rowCount As Integer
         Dim dlgResult As DialogResult
         Dim copyDone As Boolean
+        Dim saved As Boolean
         Dim frmShowAttachments As ShowAttachments
         Dim localFileString As String
         Dim attachment As Outlook.Attachment
@@ -360,8 +364,11 @@ Public Class RSControl
                     localFileString = IO.Path.GetTempPath + filestring
                     mailAttachments.Item(rowCount).SaveAsFile(localFileString)
                     fileRef = "CVDatabase\" & month2 & "\" & filestring
-                    SaveToFileServer(localFileString, fileRef)
+                    ' A name already taken on the server gets a new key, so the earlier file is kept.
+                    If Globals.ThisAddIn.DataFiles.FileExists(fileRef) Then fileRef = "CVDatabase\" & month2 & "\" & edr("Filename") & "-" & GetStringKey() & edr("FileType")
+                    saved = SaveToFileServer(localFileString, fileRef)
                     IO.File.Delete(localFileString)
+                    If Not saved Then Continue For
                     copyDone = True
                 End If
 
@@ -389,10 +396,12 @@ Public Class RSControl
 
                             If Not CBool(edr("CVDatabase")) Then
                                 fileRef = "Vacancies\" & month2 & "\" & edr("Filename") + edr("FileType")
+                                If Globals.ThisAddIn.DataFiles.FileExists(fileRef) Then fileRef = "Vacancies\" & month2 & "\" & edr("Filename") & "-" & GetStringKey() & edr("FileType")
                                 localFileString = IO.Path.GetTempPath + CStr(edr("Filename") + edr("FileType"))
                                 mailAttachments.Item(rowCount).SaveAsFile(localFileString)
-                                SaveToFileServer(localFileString, fileRef)
+                                saved = SaveToFileServer(localFileString, fileRef)
                                 IO.File.Delete(localFileString)
+                                If Not saved Then Continue For
                                 copyDone = True
                             End If
 

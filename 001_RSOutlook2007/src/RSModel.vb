@@ -10,7 +10,7 @@ Public Class RSModel
     Private dvSectors As DataView
     Private shortUser As String = ""
     Private lookup As String = "Select ContactId, DisplayName, Descriptor, ContactStatus " & _
-                                 "From Contacts Where EMail LIKE '{0}%' OR Email2 Like '{0}%'"
+                                 "From Contacts Where EMail LIKE '{0}' ESCAPE '\' OR Email2 Like '{0}' ESCAPE '\'"
 
     Public Sub New()
         dsData = Globals.ThisAddIn.dsData.Clone()
@@ -87,7 +87,11 @@ Public Class RSModel
 
         Dim dtLocals As DataTable
         Dim safeAddr As String = ""
-        If emailAddr IsNot Nothing Then safeAddr = emailAddr.Replace("'", "''")
+        If emailAddr IsNot Nothing Then safeAddr = emailAddr.Replace("'", "''").Replace("\", "\\").Replace("%", "\%").Replace("_", "\_").Replace("[", "\[")
+        If safeAddr = "" Then
+            contactRef = ""
+            Return False
+        End If
 
         dtLocals = Globals.ThisAddIn.DataServer.SQLQuery(String.Format(lookup, safeAddr))
         If dtLocals.Rows.Count = 0 Then

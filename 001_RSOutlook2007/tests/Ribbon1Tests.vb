@@ -23,11 +23,15 @@ Public Class Ribbon1Tests
         Assert.True(known.ToggleButton1.Checked And known.Button5.Enabled)
         Assert.False(known.Button2.Enabled)
 
+        AddContact("sam@find.example.org", 1)
         Dim unknown As Ribbon1 = Read(Mail("Sam Gray", "sam@find.example", "Hi", "Body"))
         unknown.ToggleButton1.PerformClick()
         Assert.Equal("Not Found", unknown.Gallery1.Label)
         Assert.True(unknown.Button2.Enabled And unknown.Button3.Enabled)
         Assert.False(unknown.ToggleButton1.Checked Or unknown.Button5.Enabled)
+        Dim noAddress As Ribbon1 = Read(Mail("No One", "", "Hi", "Body"))
+        noAddress.ToggleButton1.PerformClick()
+        Assert.Equal("Not Found", noAddress.Gallery1.Label)
     End Sub
 
     <Fact>
@@ -99,11 +103,32 @@ Public Class Ribbon1Tests
                                                    table.Rows(0)("CVDatabase") = True
                                                    f.Button1.PerformClick()
                                                End Sub)
+            Globals.ThisAddIn.DataFiles.SaveStringToFile("earlier CV", "CVDatabase\" & Month & "\unknown-cv.pdf")
             ribbon.Button4.PerformClick()
-            Assert.True(Globals.ThisAddIn.DataFiles.FileExists("CVDatabase\" & Month & "\unknown-cv.pdf"))
+            Assert.Equal("earlier CV", Globals.ThisAddIn.DataFiles.GetFileAsString("CVDatabase\" & Month & "\unknown-cv.pdf"))
+            Assert.Equal(2, Directory.GetFiles(Path.Combine(fixture.DataFolder, "CVDatabase", Month), "unknown-cv*.pdf").Length)
             Read(Mail("Sam Gray", "sam@add.example", "No files", "Body")).Button4.PerformClick()
             Assert.Equal({"Files saved to RS database"}, dialogs.Messages)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub AddToDatabaseFilesNothingWhenTheUploadFails()
+        Dim contactId As String = AddContact("blocked@add.example", 1)
+        Directory.CreateDirectory(Path.Combine(fixture.DataFolder, "CVDatabase", Month, "blocked.pdf"))
+        Using dialogs As New Dialogs()
+            Dim ribbon As Ribbon1 = Read(Mail("Ann Lee", "blocked@add.example", "CV", "Body", "blocked.pdf"))
+            ribbon.ToggleButton1.PerformClick()
+            dialogs.Answer(Of ShowAttachments)(Sub(f)
+                                                   Dim table = CType(f.DataGridView1.DataSource, DataTable)
+                                                   table.Rows(0)("CVDatabase") = True
+                                                   table.Rows(0)("Attachments") = True
+                                                   f.Button1.PerformClick()
+                                               End Sub)
+            ribbon.Button4.PerformClick()
+            Assert.NotEqual("Files saved to RS database", Assert.Single(dialogs.Messages))
+        End Using
+        Assert.Equal(0, Query("Select * From Attachments Where Id = '" & contactId & "'").Rows.Count)
     End Sub
 
     <Fact>
