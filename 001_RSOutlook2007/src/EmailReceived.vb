@@ -65,7 +65,6 @@ Public Class EmailReceived
 
     Private Sub Createlog(ByRef mailitem As Object)
 
-        Const errCaller As String = "EmailReceived.Createlog"
         Dim logText As String
         Dim dataRow As DataRow
         Dim direct As Boolean = False
@@ -152,7 +151,6 @@ Public Class EmailReceived
     ''' </summary>
     Private Function LogData(ByVal LogItemKey As String, ByRef dataText As String, ByVal seq As Integer, ByVal isDirect As Boolean) As String
 
-        Const errCaller As String = "EmailReceived.LogData"
         Dim dataRow As DataRow
         Dim linkRow As DataRow
 
@@ -183,7 +181,6 @@ Public Class EmailReceived
     ''' read as a MailItem, and also when the lookup fails, after showing the error.
     ''' </summary>
     Public Function FindContact(ByRef mailItem As Object) As Boolean
-        Const errCaller As String = "EmailReceived.FindContact"
         Try
             Cursor.Current = Cursors.WaitCursor
 
@@ -205,7 +202,6 @@ Public Class EmailReceived
     ''' </summary>
     Private Function LookupContact(ByVal emailAddr As String) As Boolean
 
-        Const errCaller As String = "EmailReceived.LookupContact"
         Dim datatable As DataTable
 
         If String.IsNullOrEmpty(emailAddr) Then
@@ -264,8 +260,6 @@ Public Class EmailReceived
         Dim attachment As Outlook.Attachment
         Dim TypeExt As String
         Dim attachmentType As Integer
-
-        Const errCaller As String = "EmailReceived.SaveAttachments"
 
         attachments = mailitem.Attachments
 
@@ -340,7 +334,6 @@ Public Class EmailReceived
     ''' </summary>
     Public Function SaveToFileServer(ByVal SourceFile As String, ByVal TargetFile As String) As Boolean
         Dim retry As Integer
-        Const errCaller As String = "EmailReceived.SaveToFileServer"
 
         Do While Not File.Exists(SourceFile)
             Thread.Sleep(500)
