@@ -311,7 +311,7 @@ Public Class RSControl
     ''' Handle attachments list
     ''' </summary>
     Public Sub Attachments()
-        Dim month2 As String = Today.ToString("MMyyyy")
+        Dim currentMonth As String = Today.ToString("MMyyyy")
         Dim mailAttachments As Outlook.Attachments
         Dim edr As DataRow
         Dim filestring As String
@@ -363,9 +363,9 @@ Public Class RSControl
                     filestring = CStr(edr("Filename") + edr("FileType"))
                     localFileString = IO.Path.GetTempPath + filestring
                     mailAttachments.Item(rowCount).SaveAsFile(localFileString)
-                    fileRef = "CVDatabase\" & month2 & "\" & filestring
+                    fileRef = "CVDatabase\" & currentMonth & "\" & filestring
                     ' A name already taken on the server gets a new key, so the earlier file is kept.
-                    If Globals.ThisAddIn.DataFiles.FileExists(fileRef) Then fileRef = "CVDatabase\" & month2 & "\" & edr("Filename") & "-" & GetStringKey() & edr("FileType")
+                    If Globals.ThisAddIn.DataFiles.FileExists(fileRef) Then fileRef = "CVDatabase\" & currentMonth & "\" & edr("Filename") & "-" & GetStringKey() & edr("FileType")
                     saved = SaveToFileServer(localFileString, fileRef)
                     IO.File.Delete(localFileString)
                     If Not saved Then Continue For
@@ -395,8 +395,8 @@ Public Class RSControl
                             End Select
 
                             If Not CBool(edr("CVDatabase")) Then
-                                fileRef = "Vacancies\" & month2 & "\" & edr("Filename") + edr("FileType")
-                                If Globals.ThisAddIn.DataFiles.FileExists(fileRef) Then fileRef = "Vacancies\" & month2 & "\" & edr("Filename") & "-" & GetStringKey() & edr("FileType")
+                                fileRef = "Vacancies\" & currentMonth & "\" & edr("Filename") + edr("FileType")
+                                If Globals.ThisAddIn.DataFiles.FileExists(fileRef) Then fileRef = "Vacancies\" & currentMonth & "\" & edr("Filename") & "-" & GetStringKey() & edr("FileType")
                                 localFileString = IO.Path.GetTempPath + CStr(edr("Filename") + edr("FileType"))
                                 mailAttachments.Item(rowCount).SaveAsFile(localFileString)
                                 saved = SaveToFileServer(localFileString, fileRef)

@@ -4,7 +4,7 @@ Public Class RSModel
     Private contactName As String
     Private contactDescriptor As Integer
     Private contactStatus As String
-    Private emailAddress1 As String = ""
+    Private mailAddress As String = ""
     Private checked As Boolean = False
     Private mailSender As String
     Private dvSectors As DataView
@@ -27,10 +27,10 @@ Public Class RSModel
 
     Public Property EmailAddress() As String
         Get
-            Return emailAddress1
+            Return mailAddress
         End Get
         Set(ByVal Value As String)
-            emailAddress1 = Value
+            mailAddress = Value
         End Set
     End Property
 
@@ -85,7 +85,7 @@ Public Class RSModel
     Public Function FindContact(ByVal emailAddr As String) As Boolean
 
 
-        Dim dtLocals As DataTable
+        Dim dtContacts As DataTable
         Dim safeAddr As String = ""
         If emailAddr IsNot Nothing Then safeAddr = emailAddr.Replace("'", "''").Replace("\", "\\").Replace("%", "\%").Replace("_", "\_").Replace("[", "\[")
         If safeAddr = "" Then
@@ -93,17 +93,17 @@ Public Class RSModel
             Return False
         End If
 
-        dtLocals = Globals.ThisAddIn.DataServer.SQLQuery(String.Format(lookup, safeAddr))
-        If dtLocals.Rows.Count = 0 Then
+        dtContacts = Globals.ThisAddIn.DataServer.SQLQuery(String.Format(lookup, safeAddr))
+        If dtContacts.Rows.Count = 0 Then
             contactRef = ""
-            dtLocals.Dispose()
+            dtContacts.Dispose()
             Return False
         End If
-        contactRef = dtLocals.Rows(0)(0).ToString()
-        contactName = dtLocals.Rows(0)(1).ToString()
-        contactDescriptor = CInt(dtLocals.Rows(0)(2).ToString())
-        contactStatus = dtLocals.Rows(0)(3).ToString()
-        dtLocals.Dispose()
+        contactRef = dtContacts.Rows(0)(0).ToString()
+        contactName = dtContacts.Rows(0)(1).ToString()
+        contactDescriptor = CInt(dtContacts.Rows(0)(2).ToString())
+        contactStatus = dtContacts.Rows(0)(3).ToString()
+        dtContacts.Dispose()
         Return True
     End Function 'FindContact
 End Class
