@@ -10,5 +10,5 @@ mono "$root/stubs/RSDBService1/bin/Debug/net48/RSDBService1.exe" 8085 tcp "$root
 server=$!
 trap 'kill $server' EXIT
 until grep -q "stand-in at" "$root/RSData/server.log"; do sleep 0.2; done
-cd "$root/001_RSOutlook2007/src/bin/Debug/net48"
+cd "$root/RSOutlook2007/src/bin/Debug/net48"
 mono Outlook.exe RSOutlook2007.dll "$mail"
