@@ -293,6 +293,8 @@ Public Class RSControl
                         RSModel.dsData.Tables("Candidates").Rows.Add(edrCandidate)
                     End If
                     RSModel.IsChecked = True
+                    RSModel.DisplayName = edrContact("DisplayName").ToString()
+                    RSModel.Descriptor = CInt(edrContact(1))
                     Globals.ThisAddIn.DataSave.SaveData(RSModel.dsData)
                     RSModel.dsData.AcceptChanges()
                     RaiseEvent ContactAdded(CStr(edrContact(0)))

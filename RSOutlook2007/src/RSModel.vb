@@ -52,10 +52,13 @@ Public Class RSModel
         End Set
     End Property
 
-    Public ReadOnly Property Descriptor() As Integer
+    Public Property Descriptor() As Integer
         Get
             Return contactDescriptor
         End Get
+        Set(ByVal Value As Integer)
+            contactDescriptor = Value
+        End Set
     End Property
 
     Public ReadOnly Property Status() As String

@@ -65,6 +65,11 @@ Public Class Ribbon1Tests
             Assert.Equal(0, Query("Select * From Contacts Where Email = 'tom@new.example'").Rows.Count)
             Assert.Equal({"Mary Jones added to RS database", "Please click 'Find Sender' to check if already in database",
                           "The sender is already in the database"}, dialogs.Messages)
+
+            dialogs.Answer(Of NewContact)(Sub(f) f.Button1.PerformClick())
+            ribbon.Button3.PerformClick()
+            ribbon.ToggleButton1.PerformClick()
+            Assert.Equal({"Name: Tom Hill", "Type: Client", "Status: "}, Items(ribbon))
         End Using
     End Sub
 
